@@ -17,11 +17,11 @@ Public Class Form1 'nb copy fftw3.dll binary
     Dim magma(0 To 255, 0 To 2) As Byte
     Dim jet(0 To 255, 0 To 2) As Byte
     Dim binary(0 To 255, 0 To 2) As Byte
-    Dim Mergb_ARGO() As Int32
+    Dim Mergb_ARGO(255) As Int32
 
-    Dim pal() As Color
-    Dim pali() As Int32
-    Dim huey() As Color
+    Dim pal(255) As Color
+    Dim pali(255) As Int32
+    Dim huey(255) As Color
 
     Friend bm_h, bm_v As Bitmap
     Dim res As String
@@ -49,6 +49,22 @@ Public Class Form1 'nb copy fftw3.dll binary
     ''' </summary>
     Sub makpal()
         Dim f0 As Int32
+        ' turbo, viridis, inferno and magma within 2 steps of the published maps, from RRGGBB
+        ' knots every K entries; jet, binary and the program's own ramps from their formulas.
+        fillramp(turbo, "2f123b3c338d4355c74674f04292ff2eb1f51accd617e2b830f1985bfa6d8dff49adf835ccec32e6d537f8be39fda02ffa7c1fef5910de3d07c62601a914008305007a0403", 12)
+        fillramp(viridis, "430053481f71423a8339538b2d698c287e8d1d938a21a7833dbb726acc5ca1da35dbe116fde725", 22)
+        fillramp(inferno, "00000207051d190b4134085d480a6b5f126c761b6d8b2167a22d61b73354cb4047dc5037ea6429f47b13fa9404fab012f8c933f0e75ff6fa98fcffa4", 14)
+        fillramp(magma, "0000020b0a27241157440e7963187f7f24819e2e7dbd3877dc4667f1605bfb835efca771ffcb8dfaecaefcfdbf", 19)
+        For f0 = 0 To 255
+            fosphor(f0, 0) = clip(2 * f0 - 255) : fosphor(f0, 1) = clip(2 * f0) : fosphor(f0, 2) = clip(2 * f0 - 255)
+            Mergb_ARGO(f0) = Color.FromArgb(clip(2 * f0 - 255), clip(2 * f0 - 255), clip(2 * f0)).ToArgb
+            pali(f0) = Color.FromArgb(clip(3 * f0), clip(3 * f0 - 255), clip(3 * f0 - 510)).ToArgb
+            For c As Int32 = 0 To 2
+                binary(f0, c) = 255 - f0
+                jet(f0, c) = clip(382.5 - Math.Abs(4 * f0 - 255 * (3 - c)))
+            Next c
+        Next f0
+
         For f0 = 0 To 255 'argb int to Color
             pal(f0) = Color.FromArgb(pali(f0))
         Next f0
@@ -68,6 +84,26 @@ Public Class Form1 'nb copy fftw3.dll binary
             ' The three-argument FromArgb takes red, green, blue, so the value named red fills the
             ' blue channel. f0=0 gives pure blue and f0=255 gives yellow.
             huey(f0) = Color.FromArgb(blue, green, red)
+        Next f0
+    End Sub
+
+    Function clip(ByVal v As Double) As Byte
+        Return Math.Max(0, Math.Min(255, v))
+    End Function
+
+    ''' <summary>
+    ''' Fills tbl by linear interpolation between RRGGBB knots at 0, K, 2K, ... and 255.
+    ''' </summary>
+    Sub fillramp(ByVal tbl(,) As Byte, ByVal knots As String, ByVal K As Int32)
+        Dim n As Int32 = knots.Length \ 6
+        For f0 As Int32 = 0 To 255
+            Dim i As Int32 = Math.Min(f0 \ K, n - 2)
+            Dim t As Double = (f0 - i * K) / (Math.Min(i * K + K, 255) - i * K)
+            For c As Int32 = 0 To 2
+                Dim v0 As Int32 = Convert.ToInt32(knots.Substring(i * 6 + c * 2, 2), 16)
+                Dim v1 As Int32 = Convert.ToInt32(knots.Substring(i * 6 + 6 + c * 2, 2), 16)
+                tbl(f0, c) = CByte(v0 + (v1 - v0) * t)
+            Next c
         Next f0
     End Sub
 
@@ -137,6 +173,8 @@ Public Class Form1 'nb copy fftw3.dll binary
         ElseIf CScapturer.iscapturing Then
             CScapturer.stopp()
         End If
+        playcleanup()
+        CScapturer.cleanup()
         ' Plans are destroyed only after capture has been stopped above.
         proc.destroy_plans()
         My.Settings.gn = VScrollBar1.Value
@@ -210,6 +248,9 @@ Public Class Form1 'nb copy fftw3.dll binary
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
+        bm_h = New Bitmap(300, 300) : bm_v = New Bitmap(300, 300)
+        fnt = New Font(FontFamily.GenericSansSerif, 8)
+        norm = ProgressBar1.Location : normu = norm + New Size(0, 4)
         hp = My.Settings.hp : vp = My.Settings.vp
         VScrollBar1.Value = My.Settings.gn
         VScrollBar2_offs.Value = My.Settings.ofs
@@ -464,8 +505,8 @@ Public Class Form1 'nb copy fftw3.dll binary
         ElseIf CScapturer.capstopped Then
             CScapturer.iscapturing = False
             CScapturer.capstopped = False
-            Label_stat.Text = "stopped"
             Button_stop.PerformClick()
+            Label_stat.Text = "stopped"
         ElseIf CScapturer.iscapturing Then
             Label_stat.Text = "listening"
         End If
