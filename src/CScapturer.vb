@@ -65,23 +65,26 @@ Module CScapturer
     Dim cinit As Boolean
 
     ''' <summary>
-    ''' Returns 1 when more than 4196 unread samples sit between bop and bip. For example, bop=30000
-    ''' and bip=2000 gives 32768-30000+2000 = 4768, so it returns 1. Equal indices count as empty.
+    ''' Returns 1 when more than a block of the decimator that will run, 4196 unread samples for dec2
+    ''' or 8292 for dec96, sit between bop and bip. For example, bop=30000 and bip=2000 gives
+    ''' 32768-30000+2000 = 4768, so dec2 may run. Equal indices count as empty.
     ''' </summary>
     Friend Function checkdec() As Integer
         Static result As Integer
+        Dim need As Integer = 4196
+        If is96 Then need = 8292
 
         result = 0
         If (bip = bop) Then Return result
 
         If (bop < bip) Then
             Dim d As Integer = bip - bop
-            If (d > 4196) Then
+            If (d > need) Then
                 result = 1
             End If
         ElseIf (bop > bip) Then
             Dim d As Integer = 32768 - bop + bip
-            If (d > 4196) Then
+            If (d > need) Then
                 result = 1
             End If
         End If
@@ -130,7 +133,7 @@ Module CScapturer
             j = j + 4
         Next i
 
-        bop = j
+        bop = j + 63
         If (bop >= 32768) Then
             bop = bop - 32768
         End If
@@ -175,7 +178,7 @@ Module CScapturer
             j = j + 8
         Next i
 
-        bop = j
+        bop = j + 79
         If (bop >= 32768) Then
             bop = bop - 32768
         End If
