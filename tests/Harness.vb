@@ -1,7 +1,3 @@
-Imports System.Collections.ObjectModel
-Imports System.Reflection
-Imports NAudio.Wave
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>

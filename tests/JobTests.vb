@@ -9,14 +9,14 @@ Public Class JobTests
         Dim bm As New Bitmap(300, 300)
         Using g As Graphics = Graphics.FromImage(bm)
             g.Clear(Color.Black)
-            GetType(Control).GetMethod("OnPaint", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.PictureBox1, {New PaintEventArgs(g, New Rectangle(0, 0, 300, 300))})
+            GetType(Control).GetMethod("OnPaint", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.PictureBox1, {New PaintEventArgs(g, New Rectangle(0, 0, 300, 300))})
         End Using
         Return bm
     End Function
 
     ' Clicks item i of the picture's right-click menu as the menu reports a mouse click.
     Private Sub Pick(ByVal f As Form1, ByVal i As Integer)
-        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.ContextMenuStrip1, {New ToolStripItemClickedEventArgs(f.ContextMenuStrip1.Items(i))})
+        GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.ContextMenuStrip1, {New ToolStripItemClickedEventArgs(f.ContextMenuStrip1.Items(i))})
     End Sub
 
     Private Sub Run(ByVal f As Form1, ByVal ms As Integer)
