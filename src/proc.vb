@@ -79,8 +79,9 @@ Module proc
         For i As Integer = 0 To 2047
             x(i) = buf2048(i) * w(i)
         Next i
-        Dim m2048() As Single = spectrum(plan2048, x, 2048)
-        Dim m4096() As Single = spectrum(plan4096, x, 4096)
+        Dim m2048(), m4096() As Single
+        If his5 Or vis5 Then m2048 = spectrum(plan2048, x, 2048)
+        If Not (his5 And vis5) Then m4096 = spectrum(plan4096, x, 4096)
 
         addcol(magcol_H, If(his5, m2048, m4096), filt_h, ave_h, slowH, horiz_off, start_h, step_h, prev_h, held_h)
         addcol(magcol_V, If(vis5, m2048, m4096), filt_v, ave_v, Not fastV, vert_off, start_v, step_v, prev_v, held_v)
