@@ -301,7 +301,8 @@ Module CScapturer
         If (proc.rate <> 48000) And (proc.rate <> 44100) And (proc.rate <> 96000) Then
             d = "Can't do " + proc.rate.ToString() + vbCrLf
         Else
-            If proc.rate = 44100 Then is44 = True
+            is44 = (proc.rate = 44100)
+            is96 = False
             ' 96000 is reported as 48000 because dec96 decimates twice as hard, which gives
             ' downstream code the same output rate as the 48000 path.
             If proc.rate = 96000 Then
@@ -367,6 +368,7 @@ Module CScapturer
     Public Sub cleanup()
 
         iscapturing = False
+        tim.Enabled = False
 
         If (cinit = False) Then Exit Sub
 

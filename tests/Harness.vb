@@ -35,7 +35,6 @@ Module Harness
         Environment.SetEnvironmentVariable("STANDIN_CAPTURE", capture)
         CScapturer.isline = False
         CScapturer.usesecond = False
-        CScapturer.is96 = False
         proc.horiz_off = 0
         proc.vert_off = 0
     End Sub

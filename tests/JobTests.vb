@@ -312,6 +312,10 @@ Public Class JobTests
     <InlineData(44100)>
     <InlineData(96000)>
     Public Sub Job19_EachRateShowsAToneAsAThinLine(ByVal rate As Integer)
+        ' A 96000 Hz device opened before leaves no trace.
+        Feeds(Tone(96000))
+        CScapturer.getdevices()
+        CScapturer.cleanup()
         Feeds(Tone(rate))
         Dim f As Form1 = Open()
         f.VScrollBar1.Value = 10
