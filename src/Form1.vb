@@ -186,7 +186,7 @@ Public Class Form1 'nb copy fftw3.dll binary
         ' Bit layout read back by Form1_Load: 8 Fast, 4 Average, 2 Expand, 1 Filter. vst uses the
         ' lower three bits.
         If Cb_FastH.Checked Then vb = 8
-        If Cb_h_average.Checked Then vb = 4
+        If Cb_h_average.Checked Then vb += 4
         If Cb_h_wide.Checked Then vb += 2
         If Cb_H_filter.Checked Then vb += 1
         My.Settings.hst = vb
@@ -256,9 +256,9 @@ Public Class Form1 'nb copy fftw3.dll binary
         VScrollBar2_offs.Value = My.Settings.ofs
         Cb_att.Checked = My.Settings.acb
         Dim ival As Int32 = My.Settings.hst
-        ' These lines only ever check a box. When a bit is clear the box keeps its designer state,
-        ' and Fast starts checked there.
-        If (ival And 8) <> 0 Then Cb_FastH.Checked = True
+        ' Fast, checked in the designer, follows its bit. The other lines only check a box, since
+        ' the rest start unchecked.
+        Cb_FastH.Checked = (ival And 8) <> 0
         If (ival And 4) <> 0 Then Cb_h_average.Checked = True
         If (ival And 2) <> 0 Then Cb_h_wide.Checked = True
         If (ival And 1) <> 0 Then Cb_H_filter.Checked = True
