@@ -114,7 +114,7 @@ Public Class Form1 'nb copy fftw3.dll binary
         Else
             res = "No WASAPI available"
         End If
-        ' A non-empty res holds the error text. The Start click and Form1_shown test it too, so
+        ' A non-empty res holds the error text. The Start click and Form1_Shown test it too, so
         ' nothing runs without a device.
         If res <> "" Then
             MessageBox.Show(res, "Error", MessageBoxButtons.OK)
@@ -122,7 +122,7 @@ Public Class Form1 'nb copy fftw3.dll binary
         End If
     End Sub
 
-    Private Sub Button3_start_Click(sender As Object, e As EventArgs) Handles Button_Start.Click
+    Private Sub Button_Start_Click(sender As Object, e As EventArgs) Handles Button_Start.Click
         If res <> "" Then Exit Sub
         ' Every checkbox is pushed into proc here because the handlers fire only on change. The
         ' inverted pairs are vis5/his5 against Expand, fastV against Slow, and slowH against Fast.
@@ -292,7 +292,7 @@ Public Class Form1 'nb copy fftw3.dll binary
         If CScapturer.isline Then Text = Text & " [line]"
     End Sub
 
-    Private Sub Form1_shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         ' Order matters: the palettes, gain and plans must all exist before Start can be clicked
         ' or the WAV file is automated.
         init()
@@ -526,12 +526,12 @@ Public Class Form1 'nb copy fftw3.dll binary
         CScapturer.useleft = CB_left.Checked
     End Sub
 
-    Private Sub VScrollBar_H_ValueChanged(sender As Object, e As EventArgs) Handles HScrollBar_V.ValueChanged
+    Private Sub HScrollBar_V_ValueChanged(sender As Object, e As EventArgs) Handles HScrollBar_V.ValueChanged
         ' The vertical offset is negated; the horizontal one is passed through as is.
         proc.vert_off = -HScrollBar_V.Value
     End Sub
 
-    Private Sub HScrollBar_V_VisibleChanged(sender As Object, e As EventArgs) Handles VScrollBar_H.ValueChanged
+    Private Sub VScrollBar_H_ValueChanged(sender As Object, e As EventArgs) Handles VScrollBar_H.ValueChanged
         proc.horiz_off = VScrollBar_H.Value
     End Sub
 
@@ -543,15 +543,15 @@ Public Class Form1 'nb copy fftw3.dll binary
         proc.his5 = Not Cb_h_wide.Checked
     End Sub
 
-    Private Sub Cb_att_ClientSizeChanged(sender As Object, e As EventArgs) Handles Cb_att.CheckedChanged
+    Private Sub Cb_att_CheckedChanged(sender As Object, e As EventArgs) Handles Cb_att.CheckedChanged
         getgain()
     End Sub
 
-    Private Sub Cb_v_extra_CheckedChanged(sender As Object, e As EventArgs) Handles Cb_v_average.CheckedChanged
+    Private Sub Cb_v_average_CheckedChanged(sender As Object, e As EventArgs) Handles Cb_v_average.CheckedChanged
         proc.ave_v = Cb_v_average.Checked
     End Sub
 
-    Private Sub Cb_h_extra_CheckedChanged(sender As Object, e As EventArgs) Handles Cb_h_average.CheckedChanged
+    Private Sub Cb_h_average_CheckedChanged(sender As Object, e As EventArgs) Handles Cb_h_average.CheckedChanged
         proc.ave_h = Cb_h_average.Checked
     End Sub
 
@@ -625,19 +625,19 @@ Public Class Form1 'nb copy fftw3.dll binary
         If neg Then CScapturer.gn = 1 / ipv Else CScapturer.gn = ipv
     End Sub
 
-    Private Sub Cb_H_filer_Click(sender As Object, e As EventArgs) Handles Cb_H_filter.CheckedChanged
+    Private Sub Cb_H_filter_CheckedChanged(sender As Object, e As EventArgs) Handles Cb_H_filter.CheckedChanged
         proc.filt_h = Cb_H_filter.Checked
     End Sub
 
-    Private Sub CB_v_filter_Click(sender As Object, e As EventArgs) Handles CB_v_filter.CheckedChanged
+    Private Sub CB_v_filter_CheckedChanged(sender As Object, e As EventArgs) Handles CB_v_filter.CheckedChanged
         proc.filt_v = CB_v_filter.Checked
     End Sub
 
-    Private Sub Cb_fastH_Checkchanged(sender As Object, e As EventArgs) Handles Cb_FastH.CheckedChanged
+    Private Sub Cb_FastH_CheckedChanged(sender As Object, e As EventArgs) Handles Cb_FastH.CheckedChanged
         proc.slowH = Not Cb_FastH.Checked
     End Sub
 
-    Private Sub Cb_Vslow_CheckStateChanged(sender As Object, e As EventArgs) Handles Cb_Vslow.CheckedChanged
+    Private Sub Cb_Vslow_CheckedChanged(sender As Object, e As EventArgs) Handles Cb_Vslow.CheckedChanged
         proc.fastV = Not Cb_Vslow.Checked
     End Sub
 
