@@ -17,7 +17,7 @@ Public Class Form1 'nb copy fftw3.dll binary
     Dim magma(0 To 255, 0 To 2) As Byte
     Dim jet(0 To 255, 0 To 2) As Byte
     Dim binary(0 To 255, 0 To 2) As Byte
-    Dim Mergb_ARGO(255) As Int32
+    Dim blue_argb(255) As Int32
 
     Dim pal(255) As Color
     Dim pali(255) As Int32
@@ -57,7 +57,7 @@ Public Class Form1 'nb copy fftw3.dll binary
         fillramp(magma, "0000020b0a27241157440e7963187f7f24819e2e7dbd3877dc4667f1605bfb835efca771ffcb8dfaecaefcfdbf", 19)
         For f0 = 0 To 255
             fosphor(f0, 0) = clip(2 * f0 - 255) : fosphor(f0, 1) = clip(2 * f0) : fosphor(f0, 2) = clip(2 * f0 - 255)
-            Mergb_ARGO(f0) = Color.FromArgb(clip(2 * f0 - 255), clip(2 * f0 - 255), clip(2 * f0)).ToArgb
+            blue_argb(f0) = Color.FromArgb(clip(2 * f0 - 255), clip(2 * f0 - 255), clip(2 * f0)).ToArgb
             pali(f0) = Color.FromArgb(clip(3 * f0), clip(3 * f0 - 255), clip(3 * f0 - 510)).ToArgb
             For c As Int32 = 0 To 2
                 binary(f0, c) = 255 - f0
@@ -73,17 +73,16 @@ Public Class Form1 'nb copy fftw3.dll binary
         For f0 = 0 To 255
             red = 0 : green = 0 : blue = 0
             If f0 <= 63.75 Then
-                red = 255 : green = f0 * 4
+                blue = 255 : green = f0 * 4
             ElseIf f0 <= 127.5 Then
-                red = (127.5 - f0) * 4 : green = 2 * f0
+                blue = (127.5 - f0) * 4 : green = 2 * f0
             ElseIf f0 <= 191.25 Then
-                green = 255 : blue = (f0 - 127.5) * 4
+                green = 255 : red = (f0 - 127.5) * 4
             Else
-                green = (f0 - 191.25) * 4 : blue = f0
+                green = (f0 - 191.25) * 4 : red = f0
             End If
-            ' The three-argument FromArgb takes red, green, blue, so the value named red fills the
-            ' blue channel. f0=0 gives pure blue and f0=255 gives yellow.
-            huey(f0) = Color.FromArgb(blue, green, red)
+            ' f0=0 gives pure blue and f0=255 gives yellow.
+            huey(f0) = Color.FromArgb(red, green, blue)
         Next f0
     End Sub
 
@@ -267,10 +266,10 @@ Public Class Form1 'nb copy fftw3.dll binary
         If (ival And 2) <> 0 Then Cb_v_wide.Checked = True
         If (ival And 1) <> 0 Then CB_v_filter.Checked = True
 
-        For Each crgumnt As String In My.Application.CommandLineArgs()
-            If crgumnt.ToLower = "line" Then CScapturer.isline = True
-            If crgumnt.ToLower = "-2" Then CScapturer.usesecond = True
-            If crgumnt.ToLower.Contains(".wav") Then wfn = crgumnt.ToLower
+        For Each argument As String In My.Application.CommandLineArgs()
+            If argument.ToLower = "line" Then CScapturer.isline = True
+            If argument.ToLower = "-2" Then CScapturer.usesecond = True
+            If argument.ToLower.Contains(".wav") Then wfn = argument.ToLower
         Next
 
         ' The file must exist and end in .wav, since the loop above only tested Contains. A WAV
@@ -401,7 +400,7 @@ Public Class Form1 'nb copy fftw3.dll binary
                             Case 9
                                 cl = Color.FromArgb(ix >> 3, ix, ix >> 3)
                             Case 10
-                                cl = Color.FromArgb(Mergb_ARGO(ix))
+                                cl = Color.FromArgb(blue_argb(ix))
                                 cl = Color.FromArgb(ix, cl)
                             Case 11
                                 cl = huey(ix)
@@ -465,7 +464,7 @@ Public Class Form1 'nb copy fftw3.dll binary
                             Case 9
                                 cl = Color.FromArgb(ix >> 3, ix, ix >> 3)
                             Case 10
-                                cl = Color.FromArgb(Mergb_ARGO(ix))
+                                cl = Color.FromArgb(blue_argb(ix))
                                 cl = Color.FromArgb(ix, cl)
                             Case 11
                                 cl = huey(ix)
