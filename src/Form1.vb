@@ -218,9 +218,9 @@ Public Class Form1 'nb copy fftw3.dll binary
                 ' placed midway.
                 Dim dat1 As Int32 = proc.start_v * proc.step_v
                 Dim dat2 As Int32 = (300 + proc.start_v) * proc.step_v
-                g1.DrawString(dat1.ToString, fnt, Brushes.White, NGAIN1, NGAIN1)
-                g1.DrawString(((dat1 + dat2) / 2).ToString, fnt, Brushes.White, 140, NGAIN1)
-                g1.DrawString(dat2.ToString, fnt, Brushes.White, 260, NGAIN1)
+                g1.DrawString(dat1.ToString, fnt, Brushes.White, 10, 10)
+                g1.DrawString(((dat1 + dat2) / 2).ToString, fnt, Brushes.White, 140, 10)
+                g1.DrawString(dat2.ToString, fnt, Brushes.White, 260, 10)
             End If
         Else
             x1 = 0 : y1 = 0
@@ -239,7 +239,7 @@ Public Class Form1 'nb copy fftw3.dll binary
                 ' Timer1_Tick.
                 Dim dat1 As Int32 = proc.start_h * proc.step_h
                 Dim dat2 As Int32 = (300 + proc.start_h) * proc.step_h
-                g1.DrawString(dat2.ToString, fnt, Brushes.White, 260, NGAIN1)
+                g1.DrawString(dat2.ToString, fnt, Brushes.White, 260, 10)
                 g1.DrawString(((dat1 + dat2) / 2).ToString, fnt, Brushes.White, 260, 140)
                 g1.DrawString(dat1.ToString, fnt, Brushes.White, 260, 280)
             End If
@@ -276,9 +276,8 @@ Public Class Form1 'nb copy fftw3.dll binary
         ' file turns off the line and second-device options.
         If wfn <> "" Then ' cmline for existing .wav file
             If File.Exists(wfn) Then
-                Dim nlength As Int32 = wfn.Length
-                ' Starting at nlength-3 takes the last four characters.
-                If Mid(wfn, nlength - 3) = ".wav" Then
+                ' Starting at Length-3 takes the last four characters.
+                If Mid(wfn, wfn.Length - 3) = ".wav" Then
                     CScapturer.isline = False
                     CScapturer.usesecond = False
                 Else
@@ -354,12 +353,10 @@ Public Class Form1 'nb copy fftw3.dll binary
         ' Entries are taken at index 1 and removed after drawing, so the whole backlog is drained
         ' in order on each tick.
         While proc.magcol_H.Count > 0
-            Dim nm As Int32 = proc.magcol_H.Count
-            If nm > 0 Then
+            If proc.magcol_H.Count > 0 Then
                 Dim mr() As Single = proc.magcol_H(1)
                 cmp = True
-                Dim le As Int32 = mr.Length() - 1
-                For ff As Int32 = 0 To le
+                For ff As Int32 = 0 To mr.Length - 1
                     Dim xs As Single = mr(ff) * mr(ff)
                     Dim cl As Color
                     If xs = 0 Then
@@ -423,16 +420,14 @@ Public Class Form1 'nb copy fftw3.dll binary
         End While
 
         While proc.magcol_V.Count > 0
-            Dim nm As Int32 = proc.magcol_V.Count
-            If nm > 0 Then
+            If proc.magcol_V.Count > 0 Then
                 Dim mr() As Single = proc.magcol_V(1)
                 ' The row moves up before writing, so bm_V_y always points at the newest row.
                 ' Paint draws from there downward, newest on top.
                 bm_V_y -= 1
                 If bm_V_y < 0 Then bm_V_y = 299
                 cmp = True
-                Dim le As Int32 = mr.Length() - 1
-                For ff As Int32 = 0 To le
+                For ff As Int32 = 0 To mr.Length - 1
                     Dim xs As Single = mr(ff) * mr(ff)
                     Dim cl As Color
                     If xs = 0 Then
@@ -555,10 +550,8 @@ Public Class Form1 'nb copy fftw3.dll binary
     End Sub
 
     Private Sub ContextMenuStrip1_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles ContextMenuStrip1.ItemClicked
-        Dim clc As ToolStripMenuItem = CType(e.ClickedItem, ToolStripMenuItem)
         Dim coll As ToolStripItemCollection = ContextMenuStrip1.Items
-        Dim index As Int32 = coll.IndexOf(clc)
-        Dim nitems As Int32 = coll.Count
+        Dim index As Int32 = coll.IndexOf(e.ClickedItem)
         If index >= 0 Then
             If index = 0 Then 'bright up 
                 ' Index 0 flips the sign, which is the brightness mode. A value of 0 stays 0 when
