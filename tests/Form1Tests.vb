@@ -1,8 +1,8 @@
 ''' <summary>
-''' One test a job of the program (JOBS.md), through Form1 as the program opens it, on the
+''' One test a feature of the program, through Form1 as the program opens it, on the
 ''' stand-in's devices fed with WAV files.
 ''' </summary>
-Public Class JobTests
+Public Class Form1Tests
 
     ' The picture as the PictureBox paints it, over its black background.
     Private Function Shot(ByVal f As Form1) As Bitmap
@@ -26,7 +26,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job01_StartOpensThePlaybackDeviceAndEnablesStart()
+    Public Sub StartOpensThePlaybackDeviceAndEnablesStart()
         Feeds(Tone(48000))
         Dim f As Form1 = Open()
         Assert.True(f.Button_Start.Enabled)
@@ -35,7 +35,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job02_03_StartDrawsTheHorizontalWaterfallAndStopStops()
+    Public Sub StartDrawsTheHorizontalWaterfallAndStopStops()
         Feeds(Tone(48000))
         Dim f As Form1 = Open()
         f.Button_Start.PerformClick()
@@ -54,7 +54,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job04_VerticalWaterfallHasTheNewestRowAtTheTop()
+    Public Sub VerticalWaterfallHasTheNewestRowAtTheTop()
         Feeds(Tone(48000))
         Dim f As Form1 = Open()
         f.RB_Vert.Checked = True
@@ -69,7 +69,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job05_ExpandAndSlowActOnTheirOwnDisplay()
+    Public Sub ExpandAndSlowActOnTheirOwnDisplay()
         Feeds(Tone(48000, 1500))
         Dim f As Form1 = Open()
         f.Cb_h_wide.Checked = True
@@ -86,7 +86,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job06_ScrollBarsMoveTheShownBand()
+    Public Sub ScrollBarsMoveTheShownBand()
         Feeds(Tone(48000))
         Dim f As Form1 = Open()
         f.VScrollBar_H.Value = -50
@@ -101,7 +101,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job07_MarkerDrawsFrequencyLabels()
+    Public Sub MarkerDrawsFrequencyLabels()
         Feeds(Tone(48000))
         Dim f As Form1 = Open()
         Run(f, 600)
@@ -122,7 +122,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job08_EachPaletteAndBrightUpPaintTheirColours()
+    Public Sub EachPaletteAndBrightUpPaintTheirColours()
         ' Colours at levels 0, 128 and 255 of each menu item; the published maps' own values.
         Dim want(,) As Integer = {{48, 18, 59, 164, 252, 60, 122, 4, 3}, {0, 0, 0, 1, 255, 1, 255, 255, 255},
             {68, 1, 84, 33, 145, 140, 253, 231, 37}, {0, 0, 4, 188, 55, 84, 252, 255, 164},
@@ -158,7 +158,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job09_GainAttAndOffsetSetTheLevels()
+    Public Sub GainAttAndOffsetSetTheLevels()
         Feeds(Tone(48000))
         Dim f As Form1 = Open()
         f.VScrollBar1.Value = 6
@@ -178,7 +178,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job10_LeftAnalysesTheLeftChannel()
+    Public Sub LeftAnalysesTheLeftChannel()
         Feeds(Wav("left", 48000, 2, 8, Function(i, c) If(c = 0, CSng(0.5 * Math.Sin(2 * Math.PI * 1000 * i / 48000)), 0)))
         Dim f As Form1 = Open()
         f.Button_Start.PerformClick()
@@ -191,7 +191,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job11_LevelBarFlashesAtTheTopAndRestsInPlace()
+    Public Sub LevelBarFlashesAtTheTopAndRestsInPlace()
         Feeds(Tone(48000))
         Dim f As Form1 = Open()
         Dim norm As Point = f.ProgressBar1.Location
@@ -210,7 +210,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job12_LineCapturesTheInputDevice()
+    Public Sub LineCapturesTheInputDevice()
         Feeds(Nothing, Tone(48000))
         Dim f As Form1 = Open("line")
         Assert.EndsWith(" [line]", f.Text)
@@ -220,7 +220,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job13_MinusTwoUsesTheSecondDevice()
+    Public Sub MinusTwoUsesTheSecondDevice()
         Feeds(Tone(48000) & ";" & Tone(48000, 2000))
         Dim f As Form1 = Open("-2")
         Assert.EndsWith(" 2", f.Text)
@@ -230,7 +230,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job14_WavFilePlaysDrawsAndStopsAtItsEnd()
+    Public Sub WavFilePlaysDrawsAndStopsAtItsEnd()
         Feeds(Nothing)
         Dim f As Form1 = Open(Tone(48000, 1000, 2))
         Assert.EndsWith(" .wav", f.Text)
@@ -242,7 +242,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job15_CaptureStopsAfterFiveSecondsWithoutData()
+    Public Sub CaptureStopsAfterFiveSecondsWithoutData()
         Feeds(Nothing)
         Dim f As Form1 = Open()
         f.Button_Start.PerformClick()
@@ -253,7 +253,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job16_SettingsAreSavedOnCloseAndReadAtStart()
+    Public Sub SettingsAreSavedOnCloseAndReadAtStart()
         Feeds(Nothing)
         Dim f As Form1 = Open()
         f.VScrollBar1.Value = 7
@@ -281,7 +281,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job17_ClosingWhileRunningStopsShowsForm3AndReleases()
+    Public Sub ClosingWhileRunningStopsShowsForm3AndReleases()
         Feeds(Nothing)
         Dim f As Form1 = Open(Tone(48000, 1000, 4))
         Pump(500)
@@ -295,7 +295,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job18_DeviceErrorsGiveTheirMessages()
+    Public Sub DeviceErrorsGiveTheirMessages()
         Feeds(Tone(22050))
         Assert.Equal("Can't do 22050" & vbCrLf, CScapturer.getdevices())
         Feeds(Tone(48000, channels:=1))
@@ -311,7 +311,7 @@ Public Class JobTests
     <InlineData(48000)>
     <InlineData(44100)>
     <InlineData(96000)>
-    Public Sub Job19_EachRateShowsAToneAsAThinLine(ByVal rate As Integer)
+    Public Sub EachRateShowsAToneAsAThinLine(ByVal rate As Integer)
         ' A 96000 Hz device opened before leaves no trace.
         Feeds(Tone(96000))
         CScapturer.getdevices()
