@@ -50,7 +50,7 @@ Module CScapturer
     Dim bip As Integer = 0
     Dim bop As Integer = 0
 
-    Dim gd As Integer = 5
+    Dim countdown As Integer = 5
 
     Dim WithEvents tim As New Timers.Timer
     Friend gn As Single
@@ -209,7 +209,7 @@ Module CScapturer
 
         ' Any arriving data refills the countdown, so the timer stops capture only after about
         ' five silent one-second ticks.
-        gd = 5
+        countdown = 5
 
         For i = 0 To bytecnt - 1 Step 8
             If useleft Then
@@ -227,11 +227,11 @@ Module CScapturer
     End Sub
 
     Private Sub tim_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tim.Elapsed
-        ' The capture is stopped after gd reaches zero. The data handler sets gd back to 5
+        ' The capture is stopped after countdown reaches zero. The data handler sets it back to 5
         ' whenever data arrives.
-        If gd > 0 Then
-            gd = gd - 1
-            If gd = 0 Then
+        If countdown > 0 Then
+            countdown = countdown - 1
+            If countdown = 0 Then
 
                 If (isline) Then
                     captureline.Stop()
@@ -344,7 +344,7 @@ Module CScapturer
             captur.Start()
         End If
 
-        gd = 5
+        countdown = 5
         tim.Interval = 1000
         tim.Enabled = True
         tim.Start()
